@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="default_getscreenwidth.aspx.vb" Inherits="hosts_default_getscreenwidth" ViewStateEncryptionMode="Always" EnableViewStateMac="true" EnableSessionState="True" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="default_getscreenwidth.aspx.vb" Inherits="hosts_default_getscreenwidth" ViewStateEncryptionMode="Always" EnableViewStateMac="true" EnableSessionState="True" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 
