@@ -4,6 +4,7 @@
 set -e
 cd "$(dirname "$0")"
 site=$(realpath "${1:-src}") port=${2:-8080}
+fastcgi=$((port + 1))
 dotnet build src/App.vbproj -nologo -v q
 [ "$site" = "$PWD/src" ] || cp -r src/bin "$site/"
 export PATH="$PWD/stubs:$PATH"
@@ -20,11 +21,11 @@ http {
       include /etc/nginx/fastcgi_params;
       fastcgi_param SCRIPT_FILENAME $site\$fastcgi_script_name;
       fastcgi_param PATH_INFO "";
-      fastcgi_pass 127.0.0.1:$((port + 1));
+      fastcgi_pass 127.0.0.1:$fastcgi;
     }
   }
 }
 CONF
-fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$((port + 1)) &
+fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$fastcgi &
 trap 'kill $!' EXIT
 nginx -e stderr -c "$conf"
